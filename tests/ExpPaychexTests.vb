@@ -153,7 +153,17 @@ Public Class ExpPaychexTests
         Assert.Equal("out/113026.csv", StartForm().tpCreateFileName(Data.Period("2026-11-30"), "out/"))
     End Sub
 
+    <Fact>
+    Public Sub CheckForUpdatesWithoutTheUpdaterShowsBothMessages()
+        ' Under the test runner the program's folder is the runner's, where no updater lies.
+        Dim Messages As List(Of String) = Click(StartForm(), "btnUpdates")
+
+        Assert.Equal(2, Messages.Count)
+        Assert.Contains("Failed to launch Paychex Preview Updater.", Messages(1))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Started.ForEach(Sub(Form) Form.Dispose())
+        Directory.Delete(Data.Root, True)
     End Sub
 End Class
