@@ -52,6 +52,8 @@ Public Class Exp_Paychex
         ' connection to this period's database.
         If tpGetPeriodDates(tpPayPeriodFileName, tpBeginPP, tpEndPP) Then
             NavigateRecords()
+        Else
+            MsgBox("The dates of the pay period " & cboxPayPeriods.Text & " could not be read.", MsgBoxStyle.Critical, "Export Error")
         End If
 
 
@@ -272,7 +274,7 @@ Public Class Exp_Paychex
                             limitdate = 0
 
                             r1.Name = .Rows(L)("NameDisplay")
-                            r1.Name = r1.Name.PadRight(25, " ")
+                            r1.Name = r1.Name.PadRight(25, " ").Substring(0, 25)
                             If Not IsDBNull(.Rows(L)("AltID")) Then
                                 r1.Emp = .Rows(L)("AltID")
                             Else
@@ -283,9 +285,11 @@ Public Class Exp_Paychex
                             ' any other length stops the export.
                             If r1.Emp.Length > 6 Then
                                 MsgBox("The Alternative ID " & r1.Emp & " for employee " & vbCrLf & vbCrLf & r1.Name & vbCrLf & vbCrLf & "is too long.", vbExclamation)
+                                F.Close()
                                 Exit Sub
                             ElseIf r1.Emp.Length = 0 Then
                                 MsgBox("The Alternative ID for employee " & vbCrLf & vbCrLf & r1.Name & vbCrLf & vbCrLf & "is blank.", vbExclamation)
+                                F.Close()
                                 Exit Sub
                             Else
                                 r1.Emp = r1.Emp.PadLeft(6, " ")
@@ -398,6 +402,7 @@ Public Class Exp_Paychex
                                 Dim Status As Object = "Employee '" + TNH + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
                                 MsgBox(Status, , "Paychex Preview Export")
                                 MsgBox("Export was not successful!", MsgBoxStyle.Critical)
+                                F.Close()
                                 Exit Sub
                             End If
                         End If

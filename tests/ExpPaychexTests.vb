@@ -11,7 +11,7 @@ Public Class ExpPaychexTests
 
     Private Const Hourly As String = "INSERT INTO tblProfile VALUES (1, 1, 'Smith, Ann', 'Ann Smith', '12', '123456', 1, 1); " &
         "INSERT INTO tblTotals VALUES (1, 2430, 60, 0, 0, 120, 0, 0, 0, 0, 0); "
-    Private Const Salaried As String = "INSERT INTO tblProfile VALUES (2, 1, 'Jones, Bob', 'Bob Jones', '7', 'Sales', 1, 0); " &
+    Private Const Salaried As String = "INSERT INTO tblProfile VALUES (2, 1, 'Jones-Whitfield, Robert Alexander', 'Bob Jones', '7', 'Sales', 1, 0); " &
         "INSERT INTO tblTotals VALUES (2, 4800, 0, 0, 0, 0, 480, 0, 0, 0, 0); "
     Private Const Inactive As String = "INSERT INTO tblProfile VALUES (3, 1, 'Gone, Old', 'Old Gone', '9', '1', 0, 1); " &
         "INSERT INTO tblTotals VALUES (3, 600, 0, 0, 0, 0, 0, 0, 0, 0, 0); "
@@ -100,7 +100,7 @@ Public Class ExpPaychexTests
         Assert.Equal({Line("12", "Smith, Ann", "123456", "5", "2.00"),
                       Line("12", "Smith, Ann", "123456", "2", "1.00"),
                       Line("12", "Smith, Ann", "123456", "1", "40.50"),
-                      Line("7", "Jones, Bob", "", "6", "8.00")},
+                      Line("7", "Jones-Whitfield, Robert A", "", "6", "8.00")},
                      File.ReadAllLines(Path.Combine(Data.Root, "Export", "4321_ta.txt")))
     End Sub
 
@@ -109,8 +109,8 @@ Public Class ExpPaychexTests
     <InlineData("NULL", "is blank.", 1)>
     <InlineData("'   '", "does not have a valid Alternative ID", 2)>
     Public Sub ExportStopsOnAnInvalidAltID(ByVal AltID As String, ByVal Message As String, ByVal Count As Integer)
-        Data.AddPeriod("2026-11-30", "INSERT INTO tblProfile VALUES (1, 1, 'Smith, Ann', 'Ann Smith', " & AltID & ", '1', 1, 1); " &
-                       "INSERT INTO tblTotals VALUES (1, 600, 0, 0, 0, 0, 0, 0, 0, 0, 0);")
+        Data.AddPeriod("2026-11-30", Hourly & "INSERT INTO tblProfile VALUES (4, 1, 'Doe, Jo', 'Jo Doe', " & AltID & ", '1', 1, 1); " &
+                       "INSERT INTO tblTotals VALUES (4, 600, 0, 0, 0, 0, 0, 0, 0, 0, 0);")
         Dim Form As Exp_Paychex = StartForm()
         Find(Of ComboBox)(Form, "cboxCompany").SelectedIndex = 0
 
@@ -118,7 +118,8 @@ Public Class ExpPaychexTests
 
         Assert.Equal(Count, Messages.Count)
         Assert.Contains(Message, Messages(0))
-        Assert.Equal(0, New FileInfo(Path.Combine(Data.Root, "Export", "0000_ta.txt")).Length)
+        ' The lines of the employees before the stop are in the file, and the file is closed.
+        Assert.Equal(3, File.ReadAllLines(Path.Combine(Data.Root, "Export", "0000_ta.txt")).Length)
     End Sub
 
     <Fact>
