@@ -59,7 +59,7 @@ Public Class Exp_Paychex
 
     End Sub
 
-    Private Sub Exp_ComputerEase_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Exp_Paychex_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Text = GetProgramTitle()
         If tpCommonMod.TPGetDataPath() Then
