@@ -14,12 +14,7 @@ Public Class Exp_Paychex
 
 #Region "Initialization"
 
-    Dim tpConnection As New OleDbConnection
-    Dim tpDataSet As New DataSet
-    Dim tpDataAdaptor As New OleDb.OleDbDataAdapter
-    Dim tpSql As String
     Dim tpPayPeriodFileName As String
-    Dim DefinitionFileName As String
     Dim tpDefinitionFileName As String
     Dim tpBeginPP As Date
     Dim tpEndPP As Date
@@ -216,8 +211,6 @@ Public Class Exp_Paychex
 
     Private Sub NavigateRecords()
 
-        Dim EmpName As String
-
         '--- Profile Table
         taExtProfile.Connection.ConnectionString = My.Settings("TPDataConnectionString")
 
@@ -233,8 +226,6 @@ Public Class Exp_Paychex
             Dim tpTotalsTable As DataTable
             Dim r As DataRow
             Dim r1 As New tpPaychexPreviewRec
-            r1 = New tpPaychexPreviewRec
-            Dim TNH As Object
 
             Dim L As Object
             Dim tpCompany As Double
@@ -246,8 +237,6 @@ Public Class Exp_Paychex
             taExtProfile.FillByPtrCompany(DsExtractData.tblProfile, tpCompany)
             Dim PathName As String
             Dim lprofile As Double
-            Dim limitdate As Double
-            Dim d As String = vbTab
 
             ' The export folder is created if it is missing, so CreateText below has a directory
             ' to write into.
@@ -271,8 +260,6 @@ Public Class Exp_Paychex
 
                         '--- Skip any profile that is not active
                         If .Rows(L)("Active") = True Then
-                            limitdate = 0
-
                             r1.Name = .Rows(L)("NameDisplay")
                             r1.Name = r1.Name.PadRight(25, " ").Substring(0, 25)
                             If Not IsDBNull(.Rows(L)("AltID")) Then
@@ -398,8 +385,7 @@ Public Class Exp_Paychex
                                 End With
 
                             Else
-                                TNH = .Rows(L)("NameLong")
-                                Dim Status As Object = "Employee '" + TNH + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
+                                Dim Status As Object = "Employee '" + .Rows(L)("NameLong") + "' does not have a valid Alternative ID number" + vbLf + vbTab + "check the employee profile in ZalvaRex Central"
                                 MsgBox(Status, , "Paychex Preview Export")
                                 MsgBox("Export was not successful!", MsgBoxStyle.Critical)
                                 F.Close()
@@ -478,9 +464,8 @@ Public Class Exp_Paychex
         '-------------------------------------------------------------------
 
         Dim PPPath As String
-        Dim PPFolder As String
         Dim ReportFolders() As String
-        Dim i, k As Object
+        Dim i As Object
         Dim FolderName, CompanyName As String
 
         PPPath = System.IO.Path.Combine(tpCommonMod.tpDataPath.Root, cboxCompany.Text)

@@ -8,11 +8,6 @@ Imports System.String
 Imports System.Array
 
 Module tpPaychexMod
-    Private tpConnection As New OleDbConnection
-    Private tpSql As String
-    Private tpDataSet As New DataSet
-    Private tpDataAdaptor As New OleDbDataAdapter
-
     ''' <summary>
     ''' A Structure, so assignment copies the record; changing a copy leaves the original unchanged.
     ''' </summary>
