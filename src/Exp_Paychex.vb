@@ -251,10 +251,8 @@ Public Class Exp_Paychex
                 Dim F As StreamWriter = File.CreateText(PathName)
                 With tpProfileTable
 
-                    ' The upper bound is one past the last row, and the guard below exits there.
                     ' An empty profile table writes an empty file.
-                    For L = 0 To .Rows.Count
-                        If L >= .Rows.Count Then Exit For
+                    For L = 0 To .Rows.Count - 1
 
                         lprofile = .Rows(L)("idxProfile")
 
